@@ -320,6 +320,29 @@ Public Class MainWindow
         End Sub
         Public Sub New()
         End Sub
+
+        ''' <summary>
+        ''' Sets the corners to the points' bounding box, grown by ProcentIncrease percent of its
+        ''' width and height, half on each side. Example: X 200..700 and Y 100..400 at 50 give
+        ''' (75, 25) and (825, 475). Empty collections leave both corners as they are.
+        ''' </summary>
+        Private Sub CalculateBondariesFromPointCollection(ByVal SortedByX_directioon As PointCollection, ByVal SortedByYdirection As PointCollection)
+            If SortedByX_directioon.Count = 0 Or SortedByYdirection.Count = 0 Then
+                Exit Sub
+            End If
+
+            Dim minX As Double = SortedByX_directioon(0).X
+            Dim maxX As Double = SortedByX_directioon(SortedByX_directioon.Count - 1).X
+            Dim minY As Double = SortedByYdirection(0).Y
+            Dim maxY As Double = SortedByYdirection(SortedByYdirection.Count - 1).Y
+
+            Dim growX As Double = (maxX - minX) * _ProcentIncrease / 100.0 / 2.0
+            Dim growY As Double = (maxY - minY) * _ProcentIncrease / 100.0 / 2.0
+
+            _TopLeft = New Point(minX - growX, minY - growY)
+            _BottomRight = New Point(maxX + growX, maxY + growY)
+        End Sub
+
         Private Function SortPoints(ByVal samplepoints As PointCollection, ByVal SortByXdirection As Boolean) As PointCollection
             'into this array store all the points.
             Dim drr(samplepoints.Count - 1) As Point
