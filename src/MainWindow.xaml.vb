@@ -71,7 +71,7 @@ Public Class MainWindow
 
                 newVoronoiLine.ParabolicCut(PtsSorted(interPointsIndex - 1),
                                              PtsSorted(interPointsIndex),
-                                             PtsSorted(interPointsIndex - 1).Y)
+                                             PtsSorted(interPointsIndex).Y)
 
                 newVoronoiLine.VoronoiParent = AllCreatedLines(0)
                 AllCreatedLines.Add(newVoronoiLine)
