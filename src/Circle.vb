@@ -130,6 +130,23 @@ Public Class Circle
 
             For k = 0 To n - 1
                 ip1 = k + 1
+                ' A zero pivot's row is swapped with the first lower row that has a nonzero entry
+                ' in column k.
+                If X(k, k) = 0 Then
+                    For i = ip1 To n - 1
+                        If X(i, k) <> 0 Then
+                            For j = k To n - 1
+                                Dim t As Double = X(k, j)
+                                X(k, j) = X(i, j)
+                                X(i, j) = t
+                            Next
+                            Dim yt As Double = Y(k)
+                            Y(k) = Y(i)
+                            Y(i) = yt
+                            Exit For
+                        End If
+                    Next
+                End If
                 For i = k To n - 1
                     If X(i, k) <> 0 Then
                         For j = ip1 To n - 1

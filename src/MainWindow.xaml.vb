@@ -60,6 +60,12 @@ Public Class MainWindow
         'from the vertex of the parabolas that determine this line, which will be from an infinite
         'distance away from that vertex.
 
+        'A new run replaces the previous one, so its lines leave the list and the canvas first.
+        For Each oldLine As Polyline In Canvas1.Children.OfType(Of Polyline)().ToList()
+            Canvas1.Children.Remove(oldLine)
+        Next
+        AllCreatedLines.Clear()
+        BeachLinePoints.Clear()
         AllCreatedLines.Add(New VoronoiLine())
 
         ' With a single point the loop body never runs, so no line is drawn.
@@ -631,6 +637,11 @@ Public Class MainWindow
                 Dim YbottomXm As Double = (Box.BottomRight.X * Me.A) + Me.B
                 Dim XleftModified As Double = (Box.BottomRight.Y - Me.B) / Me.A
 
+                ' A vertical line (A infinite) meets the top and bottom edges at its own X.
+                If Double.IsInfinity(Me.A) Then
+                    XrightModified = Me.StartPoint.X
+                    XleftModified = Me.StartPoint.X
+                End If
 
                 If StartPointCreatedByCircle = False Then
 
@@ -717,8 +728,8 @@ Public Class MainWindow
             End Sub
 
             ''' <summary>
-            ''' A vertical segment makes A infinite, and a zero-length one makes it NaN; the edge
-            ''' crossings derived from A are then infinite or NaN too.
+            ''' A vertical segment makes A infinite, which CutLinesByBoundaries handles by its X, and a
+            ''' zero-length one makes it NaN; the edge crossings derived from A are then NaN too.
             ''' </summary>
             Private Sub CalculateLineEquation(p1 As Point, p2 As Point)
                 'to create the line, the program will need the angle o the vector 
@@ -747,7 +758,7 @@ Public Class MainWindow
                 Dim y2 As Double = point2.Y
 
                 ' When Point1.Y equals point2.Y, ay equals by and the factor 0.5 / (2·ay − 2·by)
-                ' divides by zero.
+                ' divides by zero; the ends are then set after Intersection2 below.
                 Dim ay As Double = 1 / (2 * (y1 - ys))
                 Dim by As Double = 1 / (2 * (y2 - ys))
                 Dim newX1 As Double = (0.5 / ((2 * ay) - (2 * by))) * ((4 * ay * x1) - (4 * by * x2) + (2 * Math.Sqrt(
@@ -769,6 +780,14 @@ Public Class MainWindow
 
                 nP1.Y = Intersection2(nP1, Point1, ys)
                 nP2.Y = Intersection2(nP2, Point1, ys)
+
+                ' With equal Y the parabolas cross once, midway between the points; the other
+                ' crossing lies infinitely far up the vertical bisector, so an end 1 above stands in.
+                If ay = by Then
+                    nP1 = New Point((x1 + x2) / 2, 0)
+                    nP1.Y = Intersection2(nP1, Point1, ys)
+                    nP2 = New Point(nP1.X, nP1.Y - 1)
+                End If
 
                 ' Rule kept here: StartPoint gets the larger Y, which is lower on the canvas; on a
                 ' tie it gets the smaller X.
@@ -1124,7 +1143,7 @@ Public Class MainWindow
             Dim Num As Integer
             ' Callers pass a four-slot array (Dim x(3)), so Num is 3 and the fourth row holds a
             ' default (0,0) point. Column 3 stays zero, so back substitution never lets that row
-            ' reach c0..c2.
+            ' reach c0..c2, unless collinear points leave it the only pivot to swap in.
             Num = Pts.Length - 1
             Dim Mat(,) As Double = Nothing
             ReDim Mat(Num, Num)
@@ -1157,9 +1176,10 @@ Public Class MainWindow
         Private Class Elimination
 
             ''' <summary>
-            ''' Solves X·c = Y in place without pivoting. Y ends up holding the coefficients and X
-            ''' is overwritten. Three collinear or coincident points leave a zero pivot, and the
-            ''' coefficients then do not describe a circle.
+            ''' Solves X·c = Y in place, swapping a zero pivot's row with the first lower row that
+            ''' has a nonzero entry in its column. Y ends up holding the coefficients and X is
+            ''' overwritten. Three collinear or coincident points have no circle, and the
+            ''' coefficients then do not describe one.
             ''' </summary>
             Public Sub ComputeCoefficents(X As Double(,), Y As Double())
                 Dim Size As Integer
@@ -1167,6 +1187,21 @@ Public Class MainWindow
                 Size = Y.Length
                 For k = 0 To Size - 1
                     m = k + 1
+                    If (X(k, k) = 0) Then
+                        For i = m To Size - 1
+                            If (X(i, k) <> 0) Then
+                                For j = k To Size - 1
+                                    Dim t As Double = X(k, j)
+                                    X(k, j) = X(i, j)
+                                    X(i, j) = t
+                                Next j
+                                Dim yt As Double = Y(k)
+                                Y(k) = Y(i)
+                                Y(i) = yt
+                                Exit For
+                            End If
+                        Next i
+                    End If
                     For i = k To Size - 1
                         ' Each row with a nonzero entry in column k is scaled so that entry counts
                         ' as 1. The diagonal cell itself is never rewritten, and back substitution

@@ -32,11 +32,11 @@ Public Class Voronoi
 
         OriginalPointCollection = Points
         ' This constructor keeps only the Y-sorted copy, so SortedPointCollection_X is Nothing
-        ' afterwards. Boundary sorts its own copies from the original points.
+        ' afterwards. The Boundary is the box given by the two corners.
         SortedPointCollection_X = Nothing
         SortedPointCollection_Y = SortPoints(OriginalPointCollection, False)
 
-        Dim bondary As New Boundary(OriginalPointCollection)
+        Dim bondary As New Boundary(TopLeft, BottomRight)
         VoronoiBoundery = bondary
     End Sub
     ''' <summary>
