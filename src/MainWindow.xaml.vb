@@ -28,7 +28,7 @@ Public Class MainWindow
         Canvas.SetTop(el, (p.Y - (el.Height / 2)))
     End Sub
 
-    Private Sub Button1_Click(sender As Object, e As System.Windows.RoutedEventArgs) Handles btn_Voronoi.Click
+    Private Sub btn_Voronoi_Click(sender As Object, e As System.Windows.RoutedEventArgs) Handles btn_Voronoi.Click
 
         If points.Count = 0 Then
             Exit Sub
@@ -265,7 +265,7 @@ Public Class MainWindow
 
     Private Sub btn_Retangle_Click(sender As Object, e As System.Windows.RoutedEventArgs) Handles btn_Retangle.Click
         ' This local box is built from the clicked points and does not replace the box field that
-        ' Button1_Click sets.
+        ' btn_Voronoi_Click sets.
         Dim box As New Boundary(points)
         box.ReturnRectangle(Canvas1)
     End Sub
