@@ -142,7 +142,7 @@ Public Class MainWindow
     ''' turns true once a line's two ends are both already present. Vertices keep the order in which
     ''' the lines are found.
     ''' </summary>
-    Private Function GetVoroNoiGraph() As List(Of VoronoiGraphPoint)
+    Private Function GetVoronoiGraph() As List(Of VoronoiGraphPoint)
         Dim pList = New List(Of VoronoiGraphPoint)
         For pointIndex As Integer = 0 To points.Count - 1
             Dim p As New Point
@@ -202,7 +202,7 @@ Public Class MainWindow
             Dim newCircle As New Circle
             newCircle.CreatCircleFromVoronoiLine(AllCreatedLines(i), p)
 
-            If DoesBeachLineHAvePointsInsideThisCircle(newCircle) = False Then
+            If DoesBeachLineHavePointsInsideThisCircle(newCircle) = False Then
                 Return newCircle
             End If
 
@@ -213,7 +213,7 @@ Public Class MainWindow
         Return emptycircle
     End Function
 
-    Private Function DoesBeachLineHAvePointsInsideThisCircle(c As Circle) As Boolean
+    Private Function DoesBeachLineHavePointsInsideThisCircle(c As Circle) As Boolean
 
         For Each point As Point In points
             ' Creation points are skipped, including on-circle points appended by
@@ -411,7 +411,7 @@ Public Class MainWindow
             ''' Orders by the chosen axis, then by the other one, and returns 0 only for equal
             ''' points, giving Array.Sort a total order.
             ''' </summary>
-            Private Function IComparerCompare(ByVal a, ByVal b) As Integer Implements IComparer.Compare
+            Private Function Compare(ByVal a, ByVal b) As Integer Implements IComparer.Compare
 
                 Dim p1 As Point = CType(a, Point)
                 Dim p2 As Point = CType(b, Point)
@@ -866,7 +866,7 @@ Public Class MainWindow
         ''' Orders by the chosen axis, then by the other one, and returns 0 only for equal points,
         ''' giving Array.Sort a total order.
         ''' </summary>
-        Private Function IComparerCompare(ByVal a, ByVal b) As Integer Implements IComparer.Compare
+        Private Function Compare(ByVal a, ByVal b) As Integer Implements IComparer.Compare
 
             Dim p1 As Point = CType(a, Point)
             Dim p2 As Point = CType(b, Point)
