@@ -632,41 +632,41 @@ Public Class MainWindow
                 CalculateLineEquation(Me.StartPoint, Me.EndPoint)
 
                 'XModified means that the x value was changed according to Y value (of boundary)
-                Dim YUpXm As Double = (Box.TopLeft.X * Me.A) + Me.B
-                Dim XrightModified As Double = (Box.TopLeft.Y - Me.B) / Me.A
-                Dim YbottomXm As Double = (Box.BottomRight.X * Me.A) + Me.B
-                Dim XleftModified As Double = (Box.BottomRight.Y - Me.B) / Me.A
+                'YModified means that the y value was changed according to X value (of boundary)
+                Dim YleftModified As Double = (Box.TopLeft.X * Me.A) + Me.B
+                Dim XtopModified As Double = (Box.TopLeft.Y - Me.B) / Me.A
+                Dim YrightModified As Double = (Box.BottomRight.X * Me.A) + Me.B
+                Dim XbottomModified As Double = (Box.BottomRight.Y - Me.B) / Me.A
 
                 ' A vertical line (A infinite) meets the top and bottom edges at its own X.
                 If Double.IsInfinity(Me.A) Then
-                    XrightModified = Me.StartPoint.X
-                    XleftModified = Me.StartPoint.X
+                    XtopModified = Me.StartPoint.X
+                    XbottomModified = Me.StartPoint.X
                 End If
 
                 If StartPointCreatedByCircle = False Then
 
                     'the start point will be created on the top of the rectangle
-                    If XrightModified > Box.TopLeft.X Then
-                        If XrightModified < Box.BottomRight.X Then
-                            Me.StartPoint = New Point(XrightModified, Box.TopLeft.Y)
+                    If XtopModified > Box.TopLeft.X Then
+                        If XtopModified < Box.BottomRight.X Then
+                            Me.StartPoint = New Point(XtopModified, Box.TopLeft.Y)
                         Else
-                            Me.StartPoint = New Point(Box.BottomRight.X, YbottomXm)
+                            Me.StartPoint = New Point(Box.BottomRight.X, YrightModified)
                         End If
                     Else
-                        Me.StartPoint = New Point(Box.TopLeft.X, YUpXm)
+                        Me.StartPoint = New Point(Box.TopLeft.X, YleftModified)
                     End If
                 End If
 
                 If EndPointCreatedByCircle = False Then
-                    If XleftModified > Box.TopLeft.X Then
-                        If XleftModified < Box.BottomRight.X Then
-                            Me.EndPoint = New Point(XleftModified, Box.BottomRight.Y)
+                    If XbottomModified > Box.TopLeft.X Then
+                        If XbottomModified < Box.BottomRight.X Then
+                            Me.EndPoint = New Point(XbottomModified, Box.BottomRight.Y)
                         Else
-                            Me.EndPoint = New Point(Box.BottomRight.X, YbottomXm)
+                            Me.EndPoint = New Point(Box.BottomRight.X, YrightModified)
                         End If
                     Else
-                        Dim xbuttomleft As Double = (Box.TopLeft.X * Me.A) + Me.B
-                        Me.EndPoint = New Point(Box.TopLeft.X, xbuttomleft)
+                        Me.EndPoint = New Point(Box.TopLeft.X, YleftModified)
                     End If
                 End If
 
