@@ -246,19 +246,19 @@ Public Class MainWindow
     End Function
 
     ''' <summary>
-    ''' Empty input yields an empty collection, since Dim drr(-1) makes a zero-length array.
+    ''' Empty input yields an empty collection, since Dim pointArray(-1) makes a zero-length array.
     ''' </summary>
     Public Function SortPoints(ByVal samplepoints As PointCollection, ByVal SortByXdirection As Boolean) As PointCollection
         'into this array store all the points.
-        Dim drr(samplepoints.Count - 1) As Point
-        Dim da As New PointCollection
-        samplepoints.CopyTo(drr, 0)
+        Dim pointArray(samplepoints.Count - 1) As Point
+        Dim sortedPoints As New PointCollection
+        samplepoints.CopyTo(pointArray, 0)
 
-        If SortByXdirection Then Array.Sort(drr, New PointSort(PointSort.Mode.X)) Else Array.Sort(drr, New PointSort(PointSort.Mode.Y))
-        For Each p In drr
-            da.Add(p)
+        If SortByXdirection Then Array.Sort(pointArray, New PointSort(PointSort.Mode.X)) Else Array.Sort(pointArray, New PointSort(PointSort.Mode.Y))
+        For Each p In pointArray
+            sortedPoints.Add(p)
         Next
-        Return da
+        Return sortedPoints
 
     End Function
 
@@ -351,15 +351,15 @@ Public Class MainWindow
 
         Private Function SortPoints(ByVal samplepoints As PointCollection, ByVal SortByXdirection As Boolean) As PointCollection
             'into this array store all the points.
-            Dim drr(samplepoints.Count - 1) As Point
-            Dim da As New PointCollection
-            samplepoints.CopyTo(drr, 0)
+            Dim pointArray(samplepoints.Count - 1) As Point
+            Dim sortedPoints As New PointCollection
+            samplepoints.CopyTo(pointArray, 0)
 
-            If SortByXdirection Then Array.Sort(drr, New PointSort(PointSort.Mode.X)) Else Array.Sort(drr, New PointSort(PointSort.Mode.Y))
-            For Each p In drr
-                da.Add(p)
+            If SortByXdirection Then Array.Sort(pointArray, New PointSort(PointSort.Mode.X)) Else Array.Sort(pointArray, New PointSort(PointSort.Mode.Y))
+            For Each p In pointArray
+                sortedPoints.Add(p)
             Next
-            Return da
+            Return sortedPoints
 
         End Function
         Public Sub ReturnRectangle(can As Canvas)
