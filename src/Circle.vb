@@ -31,8 +31,6 @@ Public Class Circle
 
         Dim myEllipse As New Ellipse()
 
-        Dim myBrush As New SolidColorBrush()
-
         myEllipse.Fill = Brushes.Blue
         myEllipse.StrokeThickness = 2
         myEllipse.Stroke = Brushes.Blue

@@ -15,8 +15,7 @@ Public Class MainWindow
 
     Private Sub Canvas1_MouseDown(sender As Object, e As System.Windows.Input.MouseButtonEventArgs)
 
-        Dim p As New Point
-        p = e.GetPosition(Canvas1)
+        Dim p As Point = e.GetPosition(Canvas1)
 
         points.Add(p)
 
@@ -39,18 +38,16 @@ Public Class MainWindow
 
         'Add the points to a list and sort them with increasing Y value.
 
-        Dim PtsSorted As New PointCollection
         ' Sorted by Y then X, so the loop meets points from the top of the canvas downward; points
         ' itself stays in click order.
-        PtsSorted = SortPoints(points, False)
+        Dim PtsSorted As PointCollection = SortPoints(points, False)
 
         'Here we make the surrounding box with top left point as 0, 0 and the bottomright as 
         'The extents of the canvas
         Dim topleft As New Point(0, 0)
         ' The box uses the canvas's declared size (1024 × 768 in the XAML), not its rendered size.
         Dim bottomright As New Point(Canvas1.Width, Canvas1.Height)
-        Dim tempbox As New Boundary(topleft, bottomright)
-        box = tempbox
+        box = New Boundary(topleft, bottomright)
 
         Dim NumberOfCirclesFound As Integer = 0
 
@@ -85,10 +82,8 @@ Public Class MainWindow
                 BeachLinePoints.Add(PtsSorted(interPointsIndex))
 
             Else 'else the Circle Events.
-                Dim newCircle As New Circle()
-
                 'this is to check if a new circle event is created from the three points, considering all the points.
-                newCircle = CircleEvent(PtsSorted(interPointsIndex))
+                Dim newCircle As Circle = CircleEvent(PtsSorted(interPointsIndex))
 
                 'if the returned circle is not empty i.e. there are no points inside the circle but the 
                 'points found on it (Circle EVENT).
@@ -145,9 +140,8 @@ Public Class MainWindow
     Private Function GetVoronoiGraph() As List(Of VoronoiGraphPoint)
         Dim pList = New List(Of VoronoiGraphPoint)
         For pointIndex As Integer = 0 To points.Count - 1
-            Dim p As New Point
+            Dim p As Point = points(pointIndex)
             Dim pPoly As New Polygon
-            p = points(pointIndex)
             Dim isEnclosed As Boolean = False
             For i As Integer = 1 To AllCreatedLines.Count - 1
                 If AllCreatedLines(i).Contains(p) Then
@@ -280,8 +274,7 @@ Public Class MainWindow
     End Sub
 
     Private Sub Canvas1_MouseMove(sender As Object, e As System.Windows.Input.MouseEventArgs)
-        Dim p As New Point
-        p = e.GetPosition(Canvas1)
+        Dim p As Point = e.GetPosition(Canvas1)
 
         stPosition.Content = "(" + Math.Abs(p.X).ToString + "; " + Math.Abs(p.Y).ToString + ")"
 
@@ -733,8 +726,7 @@ Public Class MainWindow
             ''' </summary>
             Private Sub CalculateLineEquation(p1 As Point, p2 As Point)
                 'to create the line, the program will need the angle o the vector 
-                Dim lin As Double = (p2.Y - p1.Y) / (p2.X - p1.X)
-                Me.A = lin
+                Me.A = (p2.Y - p1.Y) / (p2.X - p1.X)
                 Me.B = (-Me.A * p1.X) + p1.Y
             End Sub
 

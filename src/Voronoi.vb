@@ -24,8 +24,7 @@ Public Class Voronoi
 
         SortedPointCollection_Y = SortPoints(OriginalPointCollection, False)
 
-        Dim bondary As New Boundary(SortedPointCollection_X, SortedPointCollection_Y)
-        VoronoiBoundery = bondary
+        VoronoiBoundery = New Boundary(SortedPointCollection_X, SortedPointCollection_Y)
     End Sub
     Public Sub New(ByVal Points As PointCollection, ByVal TopLeft As Point, ByVal BottomRight As Point)
 
@@ -36,8 +35,7 @@ Public Class Voronoi
         SortedPointCollection_X = Nothing
         SortedPointCollection_Y = SortPoints(OriginalPointCollection, False)
 
-        Dim bondary As New Boundary(TopLeft, BottomRight)
-        VoronoiBoundery = bondary
+        VoronoiBoundery = New Boundary(TopLeft, BottomRight)
     End Sub
     ''' <summary>
     ''' Returns the Produced Voronoi Graph
@@ -107,8 +105,7 @@ Public Class Voronoi
     Private Function Intersection(ByVal NewPoint As Point, ByVal OldPoint As Point, ByVal SweepLine As Double) As Polyline
         Dim a As New Polyline
         a.Points.Add(NewPoint)
-        Dim nn As New Point
-        nn = NewPoint
+        Dim nn As Point = NewPoint
         Dim t As Double = (1 / (2 * (OldPoint.Y - SweepLine)))
         t *= (Math.Pow(NewPoint.X, 2) - (2 * OldPoint.X * NewPoint.X) + Math.Pow(OldPoint.X, 2) + Math.Pow(OldPoint.Y, 2) - Math.Pow(SweepLine, 2))
 
