@@ -41,8 +41,8 @@ Public Class Circle
         can.Children.Add(myEllipse)
 
         ' Offsets by half the 5-unit size so the dot is centred on CenterPoint.
-        Canvas.SetLeft(myEllipse, Me.CenterPoint.X - 2.5)
-        Canvas.SetTop(myEllipse, Me.CenterPoint.Y - 2.5)
+        Canvas.SetLeft(myEllipse, Me.CenterPoint.X - myEllipse.Width / 2)
+        Canvas.SetTop(myEllipse, Me.CenterPoint.Y - myEllipse.Height / 2)
     End Sub
 
     Public Sub ReturnEllipse(can As Canvas)

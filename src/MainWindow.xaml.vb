@@ -1004,8 +1004,8 @@ Public Class MainWindow
             el.Height = 5
 
             can.Children.Add(el)
-            Canvas.SetLeft(el, (Me.CenterPoint.X - 2.5))
-            Canvas.SetTop(el, (Me.CenterPoint.Y - 2.5))
+            Canvas.SetLeft(el, (Me.CenterPoint.X - (el.Width / 2)))
+            Canvas.SetTop(el, (Me.CenterPoint.Y - (el.Height / 2)))
         End Sub
 
 

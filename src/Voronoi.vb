@@ -262,8 +262,8 @@ Public Class Voronoi
             e.Height = 5
             can.Children.Add(e)
             ' The 5x5 dot is shifted by half its size so it is centred on CenterPoint.
-            Controls.Canvas.SetLeft(e, CenterPoint.X - 5 / 2)
-            Controls.Canvas.SetTop(e, CenterPoint.Y - 5 / 2)
+            Controls.Canvas.SetLeft(e, CenterPoint.X - e.Width / 2)
+            Controls.Canvas.SetTop(e, CenterPoint.Y - e.Height / 2)
         End Sub
         Public Sub ReturnEllipse(ByVal can As Controls.Canvas)
             Dim e As New Ellipse
