@@ -781,7 +781,7 @@ Public Class MainWindow
                     nP2 = New Point(nP1.X, nP1.Y - 1)
                 End If
 
-                ' Rule kept here: StartPoint gets the larger Y, which is lower on the canvas; on a
+                ' StartPoint gets the larger Y, which is lower on the canvas; on a
                 ' tie it gets the smaller X.
                 If nP1.Y > nP2.Y Then
                     Me.StartPoint = nP1
